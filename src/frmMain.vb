@@ -41,7 +41,7 @@ Public Class frmMain
                 0,
                 0,
                 SourceRectangle.Width,
-                SourceRectangle.Height), SourceRectangle, GraphicsUnit.Pixel)
+                SourceRectangle.Height), New Rectangle(0, 0, ori.Width, ori.Height), GraphicsUnit.Pixel)
         ' The input image is disposed, so callers must not use it afterwards.
         ori.Dispose()
 
@@ -151,7 +151,7 @@ Public Class frmMain
         Dim OpenDialog As New OpenFileDialog
 
         With OpenDialog
-            .Filter = "PNG Image File (*.PNG)|*.PNG"
+            .Filter = "PNG Image File (*.PNG)|*.PNG;*.png"
             .Multiselect = True
         End With
 
@@ -253,7 +253,9 @@ Public Class frmMain
                     Dim bmp As Bitmap = Image.FromFile(DGV1.Item(0, Zeile).Value)
                     ' The catalog icon is always 200 px wide and keeps the ratio. For example,
                     ' 400x300 becomes 200x150.
-                    ScaleImageToWidth(bmp, 200).Save(DIR_Export & "\catalog\" & DGV_c1r & ".png", System.Drawing.Imaging.ImageFormat.Png)
+                    Using IconFile As Stream = File.Create(DIR_Export & "\catalog\" & DGV_c1r & ".png")
+                        ScaleImageToWidth(bmp, 200).Save(IconFile, System.Drawing.Imaging.ImageFormat.Png)
+                    End Using
 
 
                 Next Zeile
@@ -421,6 +423,12 @@ Public Class frmMain
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
+    End Sub
+
+    ' Mono's grid parses the typed text by the type of the cell's value, so text that is not a
+    ' number ends here instead of in CellEndEdit, and gets the same message.
+    Private Sub DGV1_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles DGV1.DataError
+        MsgBox(e.Exception.Message)
     End Sub
 
 
