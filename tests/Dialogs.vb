@@ -21,19 +21,23 @@ Module Dialogs
         Run(form, Sub() CType(form.Controls(button), Button).PerformClick(), answer)
     End Sub
 
-    ' Does act while answer handles each dialog that it opens; message boxes are noted and closed.
+    ' Does act while answer handles each dialog that it opens, once a second (Mono's file dialog
+    ' hangs when it changes folder while it still makes the icons of the last one); message boxes
+    ' are noted and closed.
     Sub Run(form As frmMain, act As Action, Optional answer As Action(Of Form) = Nothing)
         Messages.Clear()
         Dim timer As New Timer With {.Interval = 100}
+        Dim ticks = 0
         AddHandler timer.Tick,
             Sub()
+                ticks += 1
                 For Each open As Form In Application.OpenForms.Cast(Of Form).ToArray()
                     If open Is form OrElse Not open.Visible Then Continue For
                     Dim text = open.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                     If text IsNot Nothing Then
                         Messages.Add(text.GetValue(open))
                         open.Close()
-                    ElseIf answer IsNot Nothing Then
+                    ElseIf answer IsNot Nothing AndAlso ticks Mod 10 = 0 Then
                         answer(open)
                     End If
                 Next
@@ -60,16 +64,16 @@ Module Dialogs
     End Sub
 
     ' Opens the folder in the open-file dialog, selects the files of these names once it lists them
-    ' (or gives up after 3 s), and opens them.
+    ' (or gives up), and opens them.
     Function ChooseFiles(folder As String, ParamArray names As String()) As Action(Of Form)
-        Dim ticks = 0
+        Dim calls = 0
         Return Sub(dialog)
                    Dim view = Find(Of ListView)(dialog, Function(l) True)
-                   ticks += 1
-                   If ticks = 1 Then
+                   calls += 1
+                   If calls = 1 Then
                        Find(Of ComboBox)(dialog, Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = folder
                        Press(dialog, "Open")
-                   ElseIf view.Items.Count > 0 OrElse ticks > 30 Then
+                   ElseIf view.Items.Count > 0 OrElse calls > 5 Then
                        For Each item As ListViewItem In view.Items
                            item.Selected = names.Contains(item.Text)
                        Next
