@@ -21,8 +21,6 @@ Namespace My.Resources
 
         Private resourceMan As Global.System.Resources.ResourceManager
 
-        Private resourceCulture As Global.System.Globalization.CultureInfo
-
         '''<summary>
         '''  Returns the cached ResourceManager instance used by this class.
         '''</summary>
@@ -38,25 +36,11 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Overrides the current thread's CurrentUICulture property for all
-        '''  resource lookups using this strongly typed resource class.
-        '''</summary>
-        <Global.System.ComponentModel.EditorBrowsableAttribute(Global.System.ComponentModel.EditorBrowsableState.Advanced)>
-        Friend Property Culture() As Global.System.Globalization.CultureInfo
-            Get
-                Return resourceCulture
-            End Get
-            Set
-                resourceCulture = Value
-            End Set
-        End Property
-
-        '''<summary>
         '''  Looks up a localized resource of type System.Byte[].
         '''</summary>
         Friend ReadOnly Property invisibleCube() As Byte()
             Get
-                Dim obj As Object = ResourceManager.GetObject("invisibleCube", resourceCulture)
+                Dim obj As Object = ResourceManager.GetObject("invisibleCube")
                 Return CType(obj, Byte())
             End Get
         End Property
