@@ -109,8 +109,9 @@ Public Class frmMain
         ReturnValue = ReturnValue + "name#" & ID & "=" & SymbolName & vbCrLf
         ReturnValue = ReturnValue + "category#" & ID & "=" & CategoryName & vbCrLf
         ' The catalog icon path is the plan path with "plan" swapped for "catalog", e.g.
-        ' "/plan/Chair.png" becomes "/catalog/Chair.png". Every occurrence is replaced.
-        ReturnValue = ReturnValue + "icon#" & ID & "=" & Replace(iconPath, "plan", "catalog") & vbCrLf
+        ' "/plan/Chair.png" becomes "/catalog/Chair.png". Only the first occurrence, the folder,
+        ' is replaced, so a name such as "Holzplanke" stays as it is.
+        ReturnValue = ReturnValue + "icon#" & ID & "=" & Replace(iconPath, "plan", "catalog", 1, 1) & vbCrLf
         ReturnValue = ReturnValue + "planIcon#" & ID & "=" & iconPath & vbCrLf
         ReturnValue = ReturnValue + "model#" & ID & "=/invisibleCube.obj" & vbCrLf
         ReturnValue = ReturnValue + "width#" & ID & "=" & Width & vbCrLf
@@ -139,9 +140,10 @@ Public Class frmMain
         DIR_Export = FBD.SelectedPath & "\" & txtCategory.Text
 
         ' Removes the doubled backslash that appears when the selected folder already ends in "\",
-        ' as a drive root does. The category is taken at click time, so changing it later does not
-        ' move the target.
-        DIR_Export = Replace(DIR_Export, "\\", "\")
+        ' as a drive root does. The first character is kept apart, so a network path keeps its
+        ' leading "\\". The category is taken at click time, so changing it later does not move the
+        ' target.
+        DIR_Export = Mid(DIR_Export, 1, 1) & Replace(Mid(DIR_Export, 2), "\\", "\")
 
     End Sub
     '*** Ziel Zuerst Festlegen *** ABSCHNITT ***
@@ -186,8 +188,10 @@ Public Class frmMain
         Else
 
             ' Without a chosen folder, the output goes beside the program, in a folder named after
-            ' the category.
-            If DIR_Export = Nothing Then
+            ' the category as it is now. That folder is forgotten afterwards, so the next Create
+            ' follows a changed category.
+            Dim DefaultFolder As Boolean = (DIR_Export = Nothing)
+            If DefaultFolder Then
                 DIR_Export = Application.StartupPath & "\" & txtCategory.Text
             End If
 
@@ -271,6 +275,7 @@ Public Class frmMain
                 ' Any failure stops the remaining steps. Files already written stay in place.
                 MessageBox.Show("Citical Error" & vbCrLf & ex.Message & vbCrLf & ex.ToString, "ERROR", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
+            If DefaultFolder Then DIR_Export = Nothing
 
         End If
     End Sub

@@ -82,12 +82,17 @@ Public Class FormTests
                 Dim cube = New Resources.ResourceManager("SH3D_2D_Objects.Resources", GetType(frmMain).Assembly).GetObject("invisibleCube")
                 Assert.Equal(cube, File.ReadAllBytes(Path.Combine(export, "invisibleCube.obj")))
 
+                form.Controls("txtCategory").Text &= "b"
+                Click(form, "btnCreate")
+                Assert.EndsWith(Application.StartupPath & "\" & Path.GetFileName(export) & "b", Messages(0))
+
                 form.Controls("txtScale").Text = "x"
                 Click(form, "btnCreate")
                 Assert.StartsWith("Citical Error", Messages.Single())
             End Using
         Finally
             If Directory.Exists(export) Then Directory.Delete(export, True)
+            If Directory.Exists(export & "b") Then Directory.Delete(export & "b", True)
         End Try
     End Sub
 
