@@ -15,7 +15,7 @@ Public Class frmMain
                                            "# Based on Create2DSymbols.sh" & vbCrLf & vbCrLf
 
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         CultureLang()
     End Sub
 
@@ -126,7 +126,7 @@ Public Class frmMain
     End Function
     '*** CREATE PluginFurnitureCatalog.properties *** ABSCHNITT ***
     '*** Ziel Zuerst Festlegen *** ABSCHNITT ***
-    Private Sub DestFolder_Click(sender As Object, e As EventArgs) Handles btnDestFolder.Click
+    Private Sub btnDestFolder_Click(sender As Object, e As EventArgs) Handles btnDestFolder.Click
         ' Einen neuen Ordnerdialog erstellen.
         Dim FBD As New FolderBrowserDialog
         With FBD
@@ -148,7 +148,7 @@ Public Class frmMain
     End Sub
     '*** Ziel Zuerst Festlegen *** ABSCHNITT ***
     '*** File Load *** ABSCHNITT ***
-    Private Sub btnLoad_Click(sender As Object, e As EventArgs) Handles btnImport.Click
+    Private Sub btnImport_Click(sender As Object, e As EventArgs) Handles btnImport.Click
         Dim Counter As Integer = 0
         Dim OpenDialog As New OpenFileDialog
 
