@@ -364,26 +364,25 @@ Public Class frmMain
     End Sub
     '* TRANSLATE ************************************************************ ABSCHNITT *
 
-    Dim tmp_height As Integer
-    Dim tmp_width As Integer
+    Dim tmp_edited_value As Integer
+    Dim tmp_other_value As Integer
 
     Dim tmp_cell_col As Integer
     Dim tmp_cell_row As Integer
 
     Private Sub DGV1_CellBeginEdit(sender As Object, e As DataGridViewCellCancelEventArgs) Handles DGV1.CellBeginEdit
         ' Saves the values from before the edit, because CellEndEdit needs the old number.
-        ' tmp_height holds the edited column and tmp_width holds the other one.
         If DGV1.CurrentCell.ColumnIndex = 2 Then
-            tmp_height = DGV1.Item(DGV1.CurrentCell.ColumnIndex, DGV1.CurrentCell.RowIndex).Value
-            tmp_width = DGV1.Item(DGV1.CurrentCell.ColumnIndex + 1, DGV1.CurrentCell.RowIndex).Value
+            tmp_edited_value = DGV1.Item(DGV1.CurrentCell.ColumnIndex, DGV1.CurrentCell.RowIndex).Value
+            tmp_other_value = DGV1.Item(DGV1.CurrentCell.ColumnIndex + 1, DGV1.CurrentCell.RowIndex).Value
 
             tmp_cell_col = DGV1.CurrentCell.ColumnIndex
             tmp_cell_row = DGV1.CurrentCell.RowIndex
 
         End If
         If DGV1.CurrentCell.ColumnIndex = 3 Then
-            tmp_height = DGV1.Item(DGV1.CurrentCell.ColumnIndex, DGV1.CurrentCell.RowIndex).Value
-            tmp_width = DGV1.Item(DGV1.CurrentCell.ColumnIndex - 1, DGV1.CurrentCell.RowIndex).Value
+            tmp_edited_value = DGV1.Item(DGV1.CurrentCell.ColumnIndex, DGV1.CurrentCell.RowIndex).Value
+            tmp_other_value = DGV1.Item(DGV1.CurrentCell.ColumnIndex - 1, DGV1.CurrentCell.RowIndex).Value
 
             tmp_cell_col = DGV1.CurrentCell.ColumnIndex
             tmp_cell_row = DGV1.CurrentCell.RowIndex
@@ -400,28 +399,28 @@ Public Class frmMain
 
                 If DGV1.CurrentCell.ColumnIndex = 2 Then
 
-                    Dim Verhaeltniss_Row_2 As Double
+                    Dim Verhaeltniss_Col_2 As Double
                     ' The ratio is the old value over the new value of the edited column, and the
                     ' other column is divided by it. For example, a height going from 300 to 150
                     ' gives a ratio of 2, so a width of 200 becomes 100.
-                    Verhaeltniss_Row_2 = tmp_height / CInt(DGV1.Item(tmp_cell_col, tmp_cell_row).Value)
+                    Verhaeltniss_Col_2 = tmp_edited_value / CInt(DGV1.Item(tmp_cell_col, tmp_cell_row).Value)
 
-                    Dim neueHoehe As Double
-                    neueHoehe = CInt(DGV1.Item(tmp_cell_col + 1, tmp_cell_row).Value) / Verhaeltniss_Row_2
+                    Dim neueBreite As Double
+                    neueBreite = CInt(DGV1.Item(tmp_cell_col + 1, tmp_cell_row).Value) / Verhaeltniss_Col_2
 
-                    DGV1.Item(tmp_cell_col + 1, tmp_cell_row).Value = CInt(neueHoehe)
+                    DGV1.Item(tmp_cell_col + 1, tmp_cell_row).Value = CInt(neueBreite)
 
 
                 End If
                 If DGV1.CurrentCell.ColumnIndex = 3 Then
 
-                    Dim Verhaeltniss_Row_3 As Double
-                    Verhaeltniss_Row_3 = tmp_height / CInt(DGV1.Item(tmp_cell_col, tmp_cell_row).Value)
+                    Dim Verhaeltniss_Col_3 As Double
+                    Verhaeltniss_Col_3 = tmp_edited_value / CInt(DGV1.Item(tmp_cell_col, tmp_cell_row).Value)
 
-                    Dim neueBreite As Double
-                    neueBreite = CInt(DGV1.Item(tmp_cell_col - 1, tmp_cell_row).Value) / Verhaeltniss_Row_3
+                    Dim neueHoehe As Double
+                    neueHoehe = CInt(DGV1.Item(tmp_cell_col - 1, tmp_cell_row).Value) / Verhaeltniss_Col_3
 
-                    DGV1.Item(tmp_cell_col - 1, tmp_cell_row).Value = CInt(neueBreite)
+                    DGV1.Item(tmp_cell_col - 1, tmp_cell_row).Value = CInt(neueHoehe)
                 End If
             End If
 
