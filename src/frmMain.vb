@@ -25,25 +25,24 @@ Public Class frmMain
         ' 200 by height/4.
         Dim aspectRatio As Double = Bitmap.Width / NewWidth
 
-        Dim SourceRectangle As System.Drawing.Rectangle =
+        Dim TargetRectangle As System.Drawing.Rectangle =
             New System.Drawing.Rectangle(
-                CInt(0),
-                CInt(0),
+                0,
+                0,
                 CInt(Bitmap.Width / aspectRatio),
                 CInt(Bitmap.Height / aspectRatio))
 
-        Dim ori As System.Drawing.Image = Bitmap
-        Dim ResizeImage As System.Drawing.Image = New System.Drawing.Bitmap(SourceRectangle.Width, SourceRectangle.Height)
+        Dim ResizeImage As System.Drawing.Image = New System.Drawing.Bitmap(TargetRectangle.Width, TargetRectangle.Height)
         Dim Graph As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(ResizeImage)
 
         Graph.DrawImage(
-            ori, New Rectangle(
+            Bitmap, New Rectangle(
                 0,
                 0,
-                SourceRectangle.Width,
-                SourceRectangle.Height), New Rectangle(0, 0, ori.Width, ori.Height), GraphicsUnit.Pixel)
+                TargetRectangle.Width,
+                TargetRectangle.Height), New Rectangle(0, 0, Bitmap.Width, Bitmap.Height), GraphicsUnit.Pixel)
         ' The input image is disposed, so callers must not use it afterwards.
-        ori.Dispose()
+        Bitmap.Dispose()
 
         Return ResizeImage
     End Function
