@@ -36,11 +36,7 @@ Public Class frmMain
         Dim Graph As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(ResizeImage)
 
         Graph.DrawImage(
-            Bitmap, New Rectangle(
-                0,
-                0,
-                TargetRectangle.Width,
-                TargetRectangle.Height), New Rectangle(0, 0, Bitmap.Width, Bitmap.Height), GraphicsUnit.Pixel)
+            Bitmap, TargetRectangle, New Rectangle(0, 0, Bitmap.Width, Bitmap.Height), GraphicsUnit.Pixel)
         ' The input image is disposed, so callers must not use it afterwards.
         Bitmap.Dispose()
 
